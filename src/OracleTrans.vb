@@ -36,7 +36,7 @@ Public Class OracleTrans
         Try
             ErrNum = ""
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "http://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
             GetSQL = TransComponent.GetSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", QryStr, ErrNum)
         Catch ex As Exception
             ErrNum = "Server Request TimeOut Error!"
@@ -47,7 +47,7 @@ Public Class OracleTrans
         Try
             ErrNum = ""
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "http://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
             GetSQLA = TransComponent.GetSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", QryStr, ErrNum)
         Catch ex As Exception
             ErrNum = "Server Request TimeOut Error!"
@@ -58,7 +58,7 @@ Public Class OracleTrans
         Try
             ErrNum = ""
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "http://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
             DB_TmpRS = TransComponent.GetSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", QryStr, ErrNum)
         Catch ex As Exception
             ErrNum = "Server Request TimeOut Error!"
@@ -69,7 +69,7 @@ Public Class OracleTrans
         Try
             ErrNum = ""
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "http://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
             DB_LocalRS = TransComponent.GetSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", QtyStr, ErrNum)
         Catch ex As Exception
             ErrNum = "Server Request TimeOut Error!"
@@ -80,7 +80,7 @@ Public Class OracleTrans
         Try
             ErrNum = ""
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "http://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
             DB_PUT = TransComponent.PUTSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", ISql, ErrNum)
         Catch ex As Exception
             ErrNum = "Server Request TimeOut Error!"
@@ -97,7 +97,7 @@ Public Class OracleTrans
 
 
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "http://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
             APP_VER = TransComponent.GetSQL(MysqlConnect, QryStr, ErrNum)
             TransComponent = Nothing
         Catch ex As Exception

@@ -3,8 +3,22 @@ Public Class OracleTransTests
     Private ReadOnly Trans As New ERPCNN.OracleTrans With {.Server = "localhost",
         .Cnnt = "DRIVER={MySQL ODBC 3.51 Driver};SERVER=localhost;DATABASE=erp;UID=erp;"}
 
+    ' Keeps the address each call asks RDS for, then makes the object as the program's DataSpace does.
+    Private Class AddressKeeper
+        Implements RDS.DataSpace
+        Public ReadOnly Addresses As New List(Of String)
+        Public Property InternetTimeout() As Integer Implements RDS.DataSpace.InternetTimeout
+
+        Public Function CreateObject(ByVal ProgID As String, ByVal Connection As String) As Object Implements RDS.DataSpace.CreateObject
+            Addresses.Add(Connection)
+            Return New RDS.DataSpaceClass().CreateObject(ProgID, Connection)
+        End Function
+    End Class
+
     <Fact>
     Public Sub QueriesReadTheRowsThatAPutWrote()
+        Dim Space As New AddressKeeper
+        Trans.DS = Space
         Assert.True(Trans.DB_PUT({"DROP TABLE IF EXISTS t_query", "CREATE TABLE t_query (code VARCHAR(10), qty INT)",
                                   "INSERT INTO t_query VALUES ('A1', 3), ('B2', 5)"}))
         Assert.Equal("", Trans.ErrNum)
@@ -17,6 +31,8 @@ Public Class OracleTransTests
             Rs.MoveNext()
             Assert.True(Rs.EOF)
         Next
+        ' The connect string carries the password: every call goes over HTTPS.
+        Assert.Equal({"https://localhost", "https://localhost", "https://localhost", "https://localhost"}, Space.Addresses)
     End Sub
 
     <Fact>
@@ -49,10 +65,13 @@ Public Class OracleTransTests
 
     <Fact>
     Public Sub AppVerReadsTheUpdateDatabaseAsSperp()
+        Dim Space As New AddressKeeper
+        Trans.DS = Space
         Trans.UpdateServer = "localhost"
         Dim Rs = Trans.APP_VER("SELECT DATABASE() AS db, CURRENT_USER() AS who")
         Assert.Equal("", Trans.ErrNum)
         Assert.Equal("sperp", CStr(Rs.Fields("db").Value))
         Assert.Equal("sperp@localhost", CStr(Rs.Fields("who").Value))
+        Assert.Equal({"https://localhost"}, Space.Addresses)
     End Sub
 End Class
