@@ -2,7 +2,7 @@ Public Class OracleTrans
     Public TransComponent As Object
     Public DS As RDS.DataSpace = New RDS.DataSpaceClass
     Public ErrNum As String
-    Private MysqlConnect, Process_Server0 As String
+    Private MysqlConnect, mvarServer As String
     Private mvarUpdateServer As String
 
     Public Property UpdateServer() As String
@@ -16,10 +16,10 @@ Public Class OracleTrans
 
     Public Property Server() As String
         Get
-            Server = Process_Server0
+            Server = mvarServer
         End Get
         Set(ByVal Value As String)
-            Process_Server0 = Value
+            mvarServer = Value
         End Set
     End Property
 
@@ -36,7 +36,7 @@ Public Class OracleTrans
         Try
             ErrNum = ""
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & mvarServer)
             GetSQL = TransComponent.GetSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", QryStr, ErrNum)
         Catch ex As Exception
             ErrNum = "Server Request TimeOut Error!"
@@ -47,7 +47,7 @@ Public Class OracleTrans
         Try
             ErrNum = ""
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & mvarServer)
             GetSQLA = TransComponent.GetSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", QryStr, ErrNum)
         Catch ex As Exception
             ErrNum = "Server Request TimeOut Error!"
@@ -58,7 +58,7 @@ Public Class OracleTrans
         Try
             ErrNum = ""
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & mvarServer)
             DB_TmpRS = TransComponent.GetSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", QryStr, ErrNum)
         Catch ex As Exception
             ErrNum = "Server Request TimeOut Error!"
@@ -69,7 +69,7 @@ Public Class OracleTrans
         Try
             ErrNum = ""
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & mvarServer)
             DB_LocalRS = TransComponent.GetSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", QtyStr, ErrNum)
         Catch ex As Exception
             ErrNum = "Server Request TimeOut Error!"
@@ -80,7 +80,7 @@ Public Class OracleTrans
         Try
             ErrNum = ""
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & mvarServer)
             DB_PUT = TransComponent.PUTSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", ISql, ErrNum)
         Catch ex As Exception
             ErrNum = "Server Request TimeOut Error!"
@@ -97,7 +97,7 @@ Public Class OracleTrans
 
 
             DS.InternetTimeout = TimeOut * 1000
-            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & Process_Server0)
+            TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & mvarServer)
             APP_VER = TransComponent.GetSQL(MysqlConnect, QryStr, ErrNum)
             TransComponent = Nothing
         Catch ex As Exception
