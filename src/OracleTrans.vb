@@ -65,12 +65,12 @@ Public Class OracleTrans
         End Try
     End Function
 
-    Public Function DB_LocalRS(ByVal QtyStr As String, Optional ByVal TimeOut As Long = 600) As Object
+    Public Function DB_LocalRS(ByVal QryStr As String, Optional ByVal TimeOut As Long = 600) As Object
         Try
             ErrNum = ""
             DS.InternetTimeout = TimeOut * 1000
             TransComponent = DS.CreateObject("ErpDeamon.SQL", "https://" & mvarServer)
-            DB_LocalRS = TransComponent.GetSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", QtyStr, ErrNum)
+            DB_LocalRS = TransComponent.GetSQL(MysqlConnect & "pwd = YOUR_PASSWORD;", QryStr, ErrNum)
         Catch ex As Exception
             ErrNum = "Server Request TimeOut Error!"
         End Try
